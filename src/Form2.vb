@@ -1,0 +1,104 @@
+Imports System.Runtime.InteropServices
+
+Public Class Form2
+    <StructLayout(LayoutKind.Sequential)>
+    Private Structure RECT
+        Public Left As Int32
+        Public Top As Int32
+        Public Right As Int32
+        Public Bottom As Int32
+    End Structure
+
+    Private Declare Function GetActiveWindow Lib "user32" Alias "GetActiveWindow" () As IntPtr
+    Private Declare Function GetWindowRect Lib "user32" Alias "GetWindowRect" (ByVal hwnd As IntPtr, ByRef lpRect As RECT) As Int32
+    Private Sub Form2_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
+        If e.KeyCode.ToString = "B" Then
+            Me.Opacity = 0.00
+            Dim screencheck As RECT
+            GetWindowRect(GetActiveWindow, screencheck)
+            Dim bmp As Bitmap = New Bitmap((screencheck.Right - screencheck.Left), (screencheck.Bottom - screencheck.Top))
+            Dim g As Graphics = Graphics.FromImage(bmp)
+            g.CopyFromScreen(New Point(screencheck.Left, screencheck.Top), Point.Empty, bmp.Size)
+            Dim pic As Bitmap
+            pic = bmp
+            Dim ms As New System.IO.MemoryStream
+            pic.Save(ms, Imaging.ImageFormat.Gif)
+            ms.Close()
+            Dim bytearray() As Byte = ms.ToArray
+            ms.Dispose()
+            Dim b64string As String = Convert.ToBase64String(bytearray)
+            Clipboard.SetText("data:image/gif;base64," + b64string)
+            Form1.Close()
+            Me.Close()
+        ElseIf e.KeyCode.ToString = "U" Then
+            Dim Result As Integer = MessageBox.Show("Are you sure you want to upload this image to the internet?", "Are you sure?", MessageBoxButtons.YesNo)
+            If Result = DialogResult.No Then
+                MsgBox("Ok, what do you want to do with the image? Pressing 'U' will upload, 'b' will send it to your clipboard as base64, 'O' will allow you to convert any file to base64.")
+            Else
+                Threading.Thread.Sleep(700)
+                Me.Opacity = 0.00
+                Dim screencheck As RECT
+                GetWindowRect(GetActiveWindow, screencheck)
+                Dim bmp As Bitmap = New Bitmap((screencheck.Right - screencheck.Left), (screencheck.Bottom - screencheck.Top))
+                Dim g As Graphics = Graphics.FromImage(bmp)
+                g.CopyFromScreen(New Point(screencheck.Left, screencheck.Top), Point.Empty, bmp.Size)
+                Dim pic As Bitmap
+                pic = bmp
+                Dim path As String = System.IO.Directory.GetCurrentDirectory() & "/image.png"
+                pic.Save(path, Imaging.ImageFormat.Png)
+                Me.Hide()
+                NotifyIcon1.Icon = SystemIcons.Warning
+                NotifyIcon1.BalloonTipTitle = "Uploading..."
+                NotifyIcon1.BalloonTipText = "Uploading your image to our servers"
+                NotifyIcon1.BalloonTipIcon = ToolTipIcon.Warning
+                NotifyIcon1.Visible = True
+                NotifyIcon1.ShowBalloonTip(5000)
+                Dim needed As String
+                Dim wbclient As New System.Net.WebClient
+                needed = wbclient.DownloadString("https://upload.example/upload")
+                Dim wclient2 As New System.Net.WebClient
+                Dim result2() As Byte
+                Dim filename As String = path
+                result2 = wclient2.UploadFile(needed, filename)
+                Dim result3 As String = System.Text.Encoding.ASCII.GetString(result2).ToString
+                result3 = "https://upload.example/download/" & result3 & "/image.png"
+                Dim sr As New System.Net.WebClient
+                Dim sr2 As New System.Collections.Specialized.NameValueCollection
+                sr2.Add("url", result3)
+                Dim result4() As Byte = sr.UploadValues("https://short.example/", "POST", sr2)
+                Dim result5 As String = New Text.UTF8Encoding().GetString(result4)
+                Clipboard.SetText(result5)
+                System.IO.File.Delete(path)
+                NotifyIcon1.Visible = False
+                NotifyIcon1.BalloonTipTitle = "Uploaded"
+                NotifyIcon1.BalloonTipText = "Uploaded your image and copied url to clipboard."
+                NotifyIcon1.Visible = True
+                NotifyIcon1.BalloonTipIcon = ToolTipIcon.Info
+                NotifyIcon1.Icon = SystemIcons.Information
+                NotifyIcon1.ShowBalloonTip(1000)
+                Threading.Thread.Sleep(4000)
+                Me.Close()
+            End If
+        ElseIf e.KeyCode.ToString = "O" Then
+            Form3.Show()
+        End If
+    End Sub
+
+    Private Sub Form2_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Form1.Hide()
+    End Sub
+
+    Private Sub Form2_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
+        Form1.Visible = False
+        Me.KeyPreview = True
+    End Sub
+
+    Private Sub Timer1_Tick(sender As Object, e As EventArgs)
+
+    End Sub
+
+    Private Sub Form2_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+        Form1.Close()
+        Me.Close()
+    End Sub
+End Class
