@@ -51,13 +51,13 @@ Public Class Form1
 
     Private Sub Form1_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
         Dim wclient As New System.Net.WebClient
-        Dim ver As String = wclient.DownloadString("https://updates.example/update/latest")
+        Dim ver As String = wclient.DownloadString(Configuration.ConfigurationManager.AppSettings("UpdateServer") & "update/latest")
         TextBox2.Text = ver
         If TextBox2.Lines(0).ToString <> Application.ProductVersion.ToString Then
             Dim Result As Integer = MessageBox.Show("A new update is available for Screen64 Would you like to update?", "New update.", MessageBoxButtons.YesNo)
             If Result = DialogResult.Yes Then
                 Dim binPath As String = My.Application.Info.DirectoryPath
-                My.Computer.Network.DownloadFile("https://updates.example/Screen64.exe", binPath + "\Screen64.update")
+                My.Computer.Network.DownloadFile(Configuration.ConfigurationManager.AppSettings("UpdateServer") & "Screen64.exe", binPath + "\Screen64.update")
                 Dim sb As New Text.StringBuilder
                 sb.AppendLine("@echo off")
                 sb.AppendLine("del Screen64.exe")

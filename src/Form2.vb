@@ -55,17 +55,17 @@ Public Class Form2
                 NotifyIcon1.ShowBalloonTip(5000)
                 Dim needed As String
                 Dim wbclient As New System.Net.WebClient
-                needed = wbclient.DownloadString("https://upload.example/upload")
+                needed = wbclient.DownloadString(Configuration.ConfigurationManager.AppSettings("UploadServer") & "upload")
                 Dim wclient2 As New System.Net.WebClient
                 Dim result2() As Byte
                 Dim filename As String = path
                 result2 = wclient2.UploadFile(needed, filename)
                 Dim result3 As String = System.Text.Encoding.ASCII.GetString(result2).ToString
-                result3 = "https://upload.example/download/" & result3 & "/image.png"
+                result3 = Configuration.ConfigurationManager.AppSettings("UploadServer") & "download/" & result3 & "/image.png"
                 Dim sr As New System.Net.WebClient
                 Dim sr2 As New System.Collections.Specialized.NameValueCollection
                 sr2.Add("url", result3)
-                Dim result4() As Byte = sr.UploadValues("https://short.example/", "POST", sr2)
+                Dim result4() As Byte = sr.UploadValues(Configuration.ConfigurationManager.AppSettings("ShortServer"), "POST", sr2)
                 Dim result5 As String = New Text.UTF8Encoding().GetString(result4)
                 Clipboard.SetText(result5)
                 System.IO.File.Delete(path)
