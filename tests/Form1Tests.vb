@@ -4,10 +4,16 @@ Public Class Form1Tests
         Serve(FileVersionInfo.GetVersionInfo("Screen64.exe").ProductVersion,
               Sub()
                   Dim prompted As Func(Of Boolean) = Answer("New update.", DialogResult.No)
-                  Forms.Form1.Show()
-                  Assert.Equal("How to get this working:", Forms.Form1.Label1.Text)
+                  Dim came As String = Nothing
+                  Dim timer As New Timer With {.Interval = 100, .Enabled = True}
+                  AddHandler timer.Tick, Sub()
+                                             timer.Stop()
+                                             came = Application.OpenForms("Form1").Controls("Label1").Text
+                                             Application.OpenForms("Form1").Close()
+                                         End Sub
+                  Screen64.My.MyProject.Application.Run({})
+                  Assert.Equal("How to get this working:", came)
                   Assert.False(prompted())
-                  Forms.Form1.Close()
               End Sub)
     End Sub
 

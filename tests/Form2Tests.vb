@@ -26,9 +26,12 @@ Public Class Form2Tests
         Serve("1.0.0.0",
               Sub()
                   Dim asked As Func(Of Boolean) = Answer("Are you sure?", DialogResult.Yes)
-                  ShowOverlay()
+                  Dim overlay As Screen64.Form2 = ShowOverlay()
                   SendKeys.SendWait("u")
                   Assert.True(WaitFor(Function() Clipboard.ContainsText()))
+                  ' Under Mono the closed overlay's tray icon stays undisposed, and its finalizer would fail
+                  ' once the test domain's X connection is gone.
+                  overlay.NotifyIcon1.Dispose()
                   Assert.True(asked())
                   Dim png() As Byte = New Net.WebClient().DownloadData(Clipboard.GetText())
                   Assert.Equal({&H89, &H50, &H4E, &H47}, png.Take(4).Select(Function(b) CInt(b)))
