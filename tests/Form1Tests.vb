@@ -37,9 +37,11 @@ Public Class Form1Tests
     Sub ShortcutIsWrittenOnlyForAValidHotkey()
         Dim link As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), "Screen64.lnk")
         IO.File.Delete(link)
+        Dim told As Func(Of Boolean) = Answer("", DialogResult.OK)
         Assert.False(Forms.Form1.CreateShortCut("/opt/Screen64.exe", "CTRL + Z", "Screen64"))
         Assert.False(IO.File.Exists(link))
-        Dim told As Func(Of Boolean) = Answer("", DialogResult.OK)
+        Assert.False(told())
+        told = Answer("", DialogResult.OK)
         Assert.True(Forms.Form1.CreateShortCut("/opt/Screen64.exe", "SHIFT+CTRL+Z", "Screen64"))
         Assert.True(told())
         Assert.Subset(New HashSet(Of String)(IO.File.ReadAllLines(link)),
