@@ -50,23 +50,30 @@ Public Class Form1
     End Sub
 
     Private Sub Form1_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
-        Dim wclient As New System.Net.WebClient
-        Dim ver As String = wclient.DownloadString(Configuration.ConfigurationManager.AppSettings("UpdateServer") & "update/latest")
-        TextBox2.Text = ver
-        If TextBox2.Lines(0).ToString <> Application.ProductVersion.ToString Then
-            Dim Result As Integer = MessageBox.Show("A new update is available for Screen64 Would you like to update?", "New update.", MessageBoxButtons.YesNo)
-            If Result = DialogResult.Yes Then
-                Dim binPath As String = My.Application.Info.DirectoryPath
-                My.Computer.Network.DownloadFile(Configuration.ConfigurationManager.AppSettings("UpdateServer") & "Screen64.exe", binPath + "\Screen64.update")
-                Dim sb As New Text.StringBuilder
-                sb.AppendLine("@echo off")
-                sb.AppendLine("del Screen64.exe")
-                sb.AppendLine("rename Screen64.update Screen64.exe")
-                sb.AppendLine("start Screen64.exe screen")
-                IO.File.WriteAllText(binPath + "\update.bat", sb.ToString)
-                Shell(binPath + "\update.bat", AppWinStyle.MinimizedFocus)
-                Me.Close()
+        Try
+            Dim wclient As New System.Net.WebClient
+            Dim ver As String = wclient.DownloadString(Configuration.ConfigurationManager.AppSettings("UpdateServer") & "update/latest")
+            TextBox2.Text = ver
+            If TextBox2.Lines.Length > 0 AndAlso TextBox2.Lines(0).ToString <> Application.ProductVersion.ToString Then
+                Dim Result As Integer = MessageBox.Show("A new update is available for Screen64 Would you like to update?", "New update.", MessageBoxButtons.YesNo)
+                If Result = DialogResult.Yes Then
+                    Dim binPath As String = My.Application.Info.DirectoryPath
+                    My.Computer.Network.DownloadFile(Configuration.ConfigurationManager.AppSettings("UpdateServer") & "Screen64.exe", binPath + "\Screen64.update")
+                    Dim sb As New Text.StringBuilder
+                    sb.AppendLine("@echo off")
+                    sb.AppendLine("cd /d """ & binPath & """")
+                    sb.AppendLine(":wait")
+                    sb.AppendLine("del Screen64.exe")
+                    sb.AppendLine("if exist Screen64.exe goto wait")
+                    sb.AppendLine("rename Screen64.update Screen64.exe")
+                    sb.AppendLine("start Screen64.exe screen")
+                    IO.File.WriteAllText(binPath + "\update.bat", sb.ToString)
+                    Shell(binPath + "\update.bat", AppWinStyle.MinimizedFocus)
+                    Me.Close()
+                End If
             End If
-        End If
+        Catch ex As Net.WebException
+            ' no update server to be reached: the setup window goes on without the check
+        End Try
     End Sub
 End Class

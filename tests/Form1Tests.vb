@@ -18,6 +18,19 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
+    Sub SetupWindowComesUpWithoutPromptWhenTheUpdateServerIsDownOrAnswersNothing()
+        Forms.Form1.Show()
+        Forms.Form1.Close()
+        Serve("",
+              Sub()
+                  Dim prompted As Func(Of Boolean) = Answer("New update.", DialogResult.No)
+                  Forms.Form1.Show()
+                  Forms.Form1.Close()
+                  Assert.False(prompted())
+              End Sub)
+    End Sub
+
+    <Fact>
     Sub YesToAnotherVersionDownloadsItAndWritesTheBatch()
         Serve("9.9.9.9",
               Sub()
@@ -28,7 +41,7 @@ Public Class Form1Tests
                   Forms.Form1.Close()
                   Assert.True(prompted())
                   Assert.Equal(IO.File.ReadAllBytes("Screen64.exe"), IO.File.ReadAllBytes("Screen64.update"))
-                  Assert.Equal({"@echo off", "del Screen64.exe", "rename Screen64.update Screen64.exe", "start Screen64.exe screen"},
+                  Assert.Equal({"@echo off", "cd /d """ & Environment.CurrentDirectory & """", ":wait", "del Screen64.exe", "if exist Screen64.exe goto wait", "rename Screen64.update Screen64.exe", "start Screen64.exe screen"},
                                IO.File.ReadAllLines("update.bat"))
               End Sub)
     End Sub

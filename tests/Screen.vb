@@ -9,7 +9,7 @@ Module Screen
     ' Runs job while the stand-in server at the program's UpdateServer address serves version and Screen64.exe.
     Sub Serve(version As String, job As Action)
         Dim address As String = Configuration.ConfigurationManager.AppSettings("UpdateServer")
-        Dim server As Process = Process.Start("mono", String.Join(" ", "StubServer.exe", address, version, "Screen64.exe"))
+        Dim server As Process = Process.Start("mono", String.Join(" ", "StubServer.exe", address, """" & version & """", "Screen64.exe"))
         Try
             WaitFor(Function()
                         Try
@@ -21,6 +21,7 @@ Module Screen
             job()
         Finally
             server.Kill()
+            server.WaitForExit()
         End Try
     End Sub
 
