@@ -23,6 +23,8 @@ Public Class Form2
             pic = bmp
             Dim ms As New System.IO.MemoryStream
             pic.Save(ms, Imaging.ImageFormat.Gif)
+            g.Dispose()
+            pic.Dispose()
             ms.Close()
             Dim bytearray() As Byte = ms.ToArray
             ms.Dispose()
@@ -46,6 +48,8 @@ Public Class Form2
                 pic = bmp
                 Dim path As String = System.IO.Directory.GetCurrentDirectory() & "/image.png"
                 pic.Save(path, Imaging.ImageFormat.Png)
+                g.Dispose()
+                pic.Dispose()
                 Me.Hide()
                 NotifyIcon1.Icon = SystemIcons.Warning
                 NotifyIcon1.BalloonTipTitle = "Uploading..."
@@ -54,21 +58,29 @@ Public Class Form2
                 NotifyIcon1.Visible = True
                 NotifyIcon1.ShowBalloonTip(5000)
                 Dim needed As String
-                Dim wbclient As New System.Net.WebClient
-                needed = wbclient.DownloadString(Configuration.ConfigurationManager.AppSettings("UploadServer") & "upload")
-                Dim wclient2 As New System.Net.WebClient
-                Dim result2() As Byte
-                Dim filename As String = path
-                result2 = wclient2.UploadFile(needed, filename)
-                Dim result3 As String = System.Text.Encoding.ASCII.GetString(result2).ToString
-                result3 = Configuration.ConfigurationManager.AppSettings("UploadServer") & "download/" & result3 & "/image.png"
-                Dim sr As New System.Net.WebClient
-                Dim sr2 As New System.Collections.Specialized.NameValueCollection
-                sr2.Add("url", result3)
-                Dim result4() As Byte = sr.UploadValues(Configuration.ConfigurationManager.AppSettings("ShortServer"), "POST", sr2)
-                Dim result5 As String = New Text.UTF8Encoding().GetString(result4)
-                Clipboard.SetText(result5)
-                System.IO.File.Delete(path)
+                Try
+                    Dim wbclient As New System.Net.WebClient
+                    needed = wbclient.DownloadString(Configuration.ConfigurationManager.AppSettings("UploadServer") & "upload")
+                    Dim wclient2 As New System.Net.WebClient
+                    Dim result2() As Byte
+                    Dim filename As String = path
+                    result2 = wclient2.UploadFile(needed, filename)
+                    Dim result3 As String = System.Text.Encoding.ASCII.GetString(result2).ToString
+                    result3 = Configuration.ConfigurationManager.AppSettings("UploadServer") & "download/" & result3 & "/image.png"
+                    Dim sr As New System.Net.WebClient
+                    Dim sr2 As New System.Collections.Specialized.NameValueCollection
+                    sr2.Add("url", result3)
+                    Dim result4() As Byte = sr.UploadValues(Configuration.ConfigurationManager.AppSettings("ShortServer"), "POST", sr2)
+                    Dim result5 As String = New Text.UTF8Encoding().GetString(result4)
+                    Clipboard.SetText(result5)
+                Catch ex As Net.WebException
+                    NotifyIcon1.Visible = False
+                    MsgBox("The upload failed: " & ex.Message)
+                    Me.Close()
+                    Exit Sub
+                Finally
+                    System.IO.File.Delete(path)
+                End Try
                 NotifyIcon1.Visible = False
                 NotifyIcon1.BalloonTipTitle = "Uploaded"
                 NotifyIcon1.BalloonTipText = "Uploaded your image and copied url to clipboard."

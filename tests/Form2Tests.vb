@@ -40,6 +40,18 @@ Public Class Form2Tests
     End Sub
 
     <Fact>
+    Sub UThenYesWithTheServerDownSaysSoAndDeletesThePng()
+        Dim asked As Func(Of Boolean) = Answer("Are you sure?", DialogResult.Yes)
+        Dim told As Func(Of Boolean) = Answer("Screen64", DialogResult.OK)
+        Dim overlay As Screen64.Form2 = ShowOverlay()
+        SendKeys.SendWait("u")
+        Assert.True(WaitFor(Function() overlay.IsDisposed))
+        Assert.True(asked())
+        Assert.True(told())
+        Assert.False(IO.File.Exists("image.png"))
+    End Sub
+
+    <Fact>
     Sub UThenNoShowsTheHelp()
         Dim asked As Func(Of Boolean) = Answer("Are you sure?", DialogResult.No)
         Dim helped As Func(Of Boolean) = Answer("Screen64", DialogResult.OK)
