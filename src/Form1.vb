@@ -54,7 +54,7 @@ Public Class Form1
             Dim wclient As New System.Net.WebClient
             Dim ver As String = wclient.DownloadString(Configuration.ConfigurationManager.AppSettings("UpdateServer") & "update/latest")
             TextBox2.Text = ver
-            If TextBox2.Lines.Length > 0 AndAlso TextBox2.Lines(0).ToString <> Application.ProductVersion.ToString Then
+            If TextBox2.Lines.Length > 0 AndAlso TextBox2.Lines(0) <> Application.ProductVersion Then
                 Dim Result As Integer = MessageBox.Show("A new update is available for Screen64 Would you like to update?", "New update.", MessageBoxButtons.YesNo)
                 If Result = DialogResult.Yes Then
                     Dim binPath As String = My.Application.Info.DirectoryPath

@@ -12,19 +12,17 @@ Public Class Form2
     Private Declare Function GetActiveWindow Lib "user32" Alias "GetActiveWindow" () As IntPtr
     Private Declare Function GetWindowRect Lib "user32" Alias "GetWindowRect" (ByVal hwnd As IntPtr, ByRef lpRect As RECT) As Int32
     Private Sub Form2_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
-        If e.KeyCode.ToString = "B" Then
+        If e.KeyCode = Keys.B Then
             Me.Opacity = 0.00
             Dim screencheck As RECT
             GetWindowRect(GetActiveWindow, screencheck)
             Dim bmp As Bitmap = New Bitmap((screencheck.Right - screencheck.Left), (screencheck.Bottom - screencheck.Top))
             Dim g As Graphics = Graphics.FromImage(bmp)
             g.CopyFromScreen(New Point(screencheck.Left, screencheck.Top), Point.Empty, bmp.Size)
-            Dim pic As Bitmap
-            pic = bmp
             Dim ms As New System.IO.MemoryStream
-            pic.Save(ms, Imaging.ImageFormat.Gif)
+            bmp.Save(ms, Imaging.ImageFormat.Gif)
             g.Dispose()
-            pic.Dispose()
+            bmp.Dispose()
             ms.Close()
             Dim bytearray() As Byte = ms.ToArray
             ms.Dispose()
@@ -32,7 +30,7 @@ Public Class Form2
             Clipboard.SetText("data:image/gif;base64," + b64string)
             Form1.Close()
             Me.Close()
-        ElseIf e.KeyCode.ToString = "U" Then
+        ElseIf e.KeyCode = Keys.U Then
             Dim Result As Integer = MessageBox.Show("Are you sure you want to upload this image to the internet?", "Are you sure?", MessageBoxButtons.YesNo)
             If Result = DialogResult.No Then
                 MsgBox("Ok, what do you want to do with the image? Pressing 'U' will upload, 'b' will send it to your clipboard as base64, 'O' will allow you to convert any file to base64.")
@@ -44,12 +42,10 @@ Public Class Form2
                 Dim bmp As Bitmap = New Bitmap((screencheck.Right - screencheck.Left), (screencheck.Bottom - screencheck.Top))
                 Dim g As Graphics = Graphics.FromImage(bmp)
                 g.CopyFromScreen(New Point(screencheck.Left, screencheck.Top), Point.Empty, bmp.Size)
-                Dim pic As Bitmap
-                pic = bmp
                 Dim path As String = System.IO.Directory.GetCurrentDirectory() & "/image.png"
-                pic.Save(path, Imaging.ImageFormat.Png)
+                bmp.Save(path, Imaging.ImageFormat.Png)
                 g.Dispose()
-                pic.Dispose()
+                bmp.Dispose()
                 Me.Hide()
                 NotifyIcon1.Icon = SystemIcons.Warning
                 NotifyIcon1.BalloonTipTitle = "Uploading..."
@@ -63,9 +59,8 @@ Public Class Form2
                     needed = wbclient.DownloadString(Configuration.ConfigurationManager.AppSettings("UploadServer") & "upload")
                     Dim wclient2 As New System.Net.WebClient
                     Dim result2() As Byte
-                    Dim filename As String = path
-                    result2 = wclient2.UploadFile(needed, filename)
-                    Dim result3 As String = System.Text.Encoding.ASCII.GetString(result2).ToString
+                    result2 = wclient2.UploadFile(needed, path)
+                    Dim result3 As String = System.Text.Encoding.ASCII.GetString(result2)
                     result3 = Configuration.ConfigurationManager.AppSettings("UploadServer") & "download/" & result3 & "/image.png"
                     Dim sr As New System.Net.WebClient
                     Dim sr2 As New System.Collections.Specialized.NameValueCollection
@@ -91,7 +86,7 @@ Public Class Form2
                 Threading.Thread.Sleep(4000)
                 Me.Close()
             End If
-        ElseIf e.KeyCode.ToString = "O" Then
+        ElseIf e.KeyCode = Keys.O Then
             Form3.Show()
         End If
     End Sub
