@@ -14,11 +14,11 @@ Public Class Form2
     Private Sub Form2_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.B Then
             Me.Opacity = 0.00
-            Dim screencheck As RECT
-            GetWindowRect(GetActiveWindow, screencheck)
-            Dim bmp As Bitmap = New Bitmap((screencheck.Right - screencheck.Left), (screencheck.Bottom - screencheck.Top))
+            Dim windowRect As RECT
+            GetWindowRect(GetActiveWindow, windowRect)
+            Dim bmp As Bitmap = New Bitmap((windowRect.Right - windowRect.Left), (windowRect.Bottom - windowRect.Top))
             Dim g As Graphics = Graphics.FromImage(bmp)
-            g.CopyFromScreen(New Point(screencheck.Left, screencheck.Top), Point.Empty, bmp.Size)
+            g.CopyFromScreen(New Point(windowRect.Left, windowRect.Top), Point.Empty, bmp.Size)
             Dim ms As New System.IO.MemoryStream
             bmp.Save(ms, Imaging.ImageFormat.Gif)
             g.Dispose()
@@ -37,11 +37,11 @@ Public Class Form2
             Else
                 Threading.Thread.Sleep(700)
                 Me.Opacity = 0.00
-                Dim screencheck As RECT
-                GetWindowRect(GetActiveWindow, screencheck)
-                Dim bmp As Bitmap = New Bitmap((screencheck.Right - screencheck.Left), (screencheck.Bottom - screencheck.Top))
+                Dim windowRect As RECT
+                GetWindowRect(GetActiveWindow, windowRect)
+                Dim bmp As Bitmap = New Bitmap((windowRect.Right - windowRect.Left), (windowRect.Bottom - windowRect.Top))
                 Dim g As Graphics = Graphics.FromImage(bmp)
-                g.CopyFromScreen(New Point(screencheck.Left, screencheck.Top), Point.Empty, bmp.Size)
+                g.CopyFromScreen(New Point(windowRect.Left, windowRect.Top), Point.Empty, bmp.Size)
                 Dim path As String = System.IO.Directory.GetCurrentDirectory() & "/image.png"
                 bmp.Save(path, Imaging.ImageFormat.Png)
                 g.Dispose()
@@ -53,21 +53,21 @@ Public Class Form2
                 NotifyIcon1.BalloonTipIcon = ToolTipIcon.Warning
                 NotifyIcon1.Visible = True
                 NotifyIcon1.ShowBalloonTip(5000)
-                Dim needed As String
+                Dim uploadAddress As String
                 Try
                     Dim wbclient As New System.Net.WebClient
-                    needed = wbclient.DownloadString(Configuration.ConfigurationManager.AppSettings("UploadServer") & "upload")
+                    uploadAddress = wbclient.DownloadString(Configuration.ConfigurationManager.AppSettings("UploadServer") & "upload")
                     Dim wclient2 As New System.Net.WebClient
-                    Dim result2() As Byte
-                    result2 = wclient2.UploadFile(needed, path)
-                    Dim result3 As String = System.Text.Encoding.ASCII.GetString(result2)
-                    result3 = Configuration.ConfigurationManager.AppSettings("UploadServer") & "download/" & result3 & "/image.png"
-                    Dim sr As New System.Net.WebClient
-                    Dim sr2 As New System.Collections.Specialized.NameValueCollection
-                    sr2.Add("url", result3)
-                    Dim result4() As Byte = sr.UploadValues(Configuration.ConfigurationManager.AppSettings("ShortServer"), "POST", sr2)
-                    Dim result5 As String = New Text.UTF8Encoding().GetString(result4)
-                    Clipboard.SetText(result5)
+                    Dim uploadAnswer() As Byte
+                    uploadAnswer = wclient2.UploadFile(uploadAddress, path)
+                    Dim imageAddress As String = System.Text.Encoding.ASCII.GetString(uploadAnswer)
+                    imageAddress = Configuration.ConfigurationManager.AppSettings("UploadServer") & "download/" & imageAddress & "/image.png"
+                    Dim shortener As New System.Net.WebClient
+                    Dim fields As New System.Collections.Specialized.NameValueCollection
+                    fields.Add("url", imageAddress)
+                    Dim shortAnswer() As Byte = shortener.UploadValues(Configuration.ConfigurationManager.AppSettings("ShortServer"), "POST", fields)
+                    Dim shortAddress As String = New Text.UTF8Encoding().GetString(shortAnswer)
+                    Clipboard.SetText(shortAddress)
                 Catch ex As Net.WebException
                     NotifyIcon1.Visible = False
                     MsgBox("The upload failed: " & ex.Message)
